@@ -176,7 +176,7 @@ Public Class frmMain
                                   "if (previous.DOWN = ""FALSE"" or previous.DOWN = NULL) and DOWN = ""TRUE"" then SNAPSHOT last downtime start date" & vbCrLf &
                                   "if previous.DOWN = ""TRUE"" and DOWN = ""TRUE"" then downtime duration = downtime duration + (CURRENT.SECONDS - PREVIOUS.SECONDS)" & vbCrLf &
                                   "if previous.DOWN = ""TRUE"" and DOWN = ""TRUE"" then job downtime = job downtime + (CURRENT.SECONDS - PREVIOUS.SECONDS)" & vbCrLf &
-                                  "job downtime in hours = (job downtime - ((job downtime \ 86400) * 86400)) / 3600" & vbCrLf &
+                                  "job downtime in hours = job downtime / 3600" & vbCrLf &
                                   "if previous.DOWN = ""TRUE"" and DOWN = ""TRUE"" then shift downtime = shift downtime + (CURRENT.SECONDS - PREVIOUS.SECONDS)" & vbCrLf &
                                   "if previous.DOWN = ""TRUE"" and DOWN = ""FALSE"" then last downtime end date = CURRENT.TIMESTAMP" & vbCrLf &
                                   "if previous.DOWN = ""TRUE"" and DOWN = ""FALSE"" then last downtime duration = CURRENT.TIMESTAMP - last downtime start date" & vbCrLf &
