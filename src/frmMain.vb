@@ -690,8 +690,8 @@ Public Class frmMain
                 ' from Directory.GetCurrentDirectory() rather than strCurrentDirectory, so both
                 ' must name the same folder.
                 Directory.CreateDirectory(strCurrentDirectory & TRACKERDEMO)
-                Directory.CreateDirectory(strCurrentDirectory & "TrackerDemo\Cycles")
-                Directory.CreateDirectory(strCurrentDirectory & "TrackerDemo\States")
+                Directory.CreateDirectory(strCurrentDirectory & TRACKERDEMO & "\Cycles")
+                Directory.CreateDirectory(strCurrentDirectory & TRACKERDEMO & "\States")
 
                 ' Shown only during the 48 ticks of state 1.
                 ProgressBar1.Visible = True
@@ -735,7 +735,7 @@ Public Class frmMain
                 strMachines = strMachineNames.Split(CChar(vbTab))
                 For Each strMachine In strMachines
                     If strMachine <> "" Then
-                        File.WriteAllText(strCurrentDirectory & "TrackerDemo\" & strMachine, "")
+                        File.WriteAllText(strCurrentDirectory & TRACKERDEMO & "\" & strMachine, "")
                     End If
                 Next
 
@@ -762,23 +762,23 @@ Public Class frmMain
                 ' create the demo Fields file
 
                 Me.Label1.Text = Me.Label1.Text & "creating the Fields file" & vbCrLf
-                File.WriteAllText(strCurrentDirectory & "Machine Group 1\Fields.txt", strFields)
+                File.WriteAllText(strCurrentDirectory & MACHINEGROUP1 & "Fields.txt", strFields)
 
                 Me.Label1.Text = Me.Label1.Text & "creating the presets directory" & vbCrLf
-                Directory.CreateDirectory(strCurrentDirectory & "Machine Group 1\Presets\")
+                Directory.CreateDirectory(strCurrentDirectory & MACHINEGROUP1 & PRESETS)
 
             Case 4
 
                 ' create the demo preset files
 
-                File.WriteAllText(strCurrentDirectory & "Machine Group 1\Presets\Doohickeys.txt", strDoohickeysPreset)
+                File.WriteAllText(strCurrentDirectory & MACHINEGROUP1 & PRESETS & "Doohickeys.txt", strDoohickeysPreset)
 
-                File.WriteAllText(strCurrentDirectory & "Machine Group 1\Presets\Gizmos.txt", strGizmosPreset)
+                File.WriteAllText(strCurrentDirectory & MACHINEGROUP1 & PRESETS & "Gizmos.txt", strGizmosPreset)
 
-                File.WriteAllText(strCurrentDirectory & "Machine Group 1\Presets\Widgets.txt", strWidgetsPreset)
+                File.WriteAllText(strCurrentDirectory & MACHINEGROUP1 & PRESETS & "Widgets.txt", strWidgetsPreset)
 
                 Me.Label1.Text = Me.Label1.Text & "creating the queued directory" & vbCrLf
-                Directory.CreateDirectory(strCurrentDirectory & "Machine Group 1\Queued\")
+                Directory.CreateDirectory(strCurrentDirectory & MACHINEGROUP1 & QUEUED)
                 ' Four hours back from now. It is held in a Static so that states 5 and 6, run on
                 ' later ticks, build the same folder name.
                 Call ConvertDateToTimestamp("", DateAdd(DateInterval.Hour, -4, Now), strQueuedDirectoryTimestamp)
@@ -789,24 +789,24 @@ Public Class frmMain
                 ' Only Gizmos carries a timestamp between the brackets; the other queued folders
                 ' use empty brackets. Each folder name here must match the one written to in state
                 ' 6 character for character.
-                Directory.CreateDirectory(strCurrentDirectory & "Machine Group 1\Queued\" & "[" & strQueuedDirectoryTimestamp & "] Gizmos\")
-                Directory.CreateDirectory(strCurrentDirectory & "Machine Group 1\Queued\" & "[] Doohickeys\")
-                Directory.CreateDirectory(strCurrentDirectory & "Machine Group 1\Queued\" & "[] Widgets\")
+                Directory.CreateDirectory(strCurrentDirectory & MACHINEGROUP1 & QUEUED & "[" & strQueuedDirectoryTimestamp & "] Gizmos\")
+                Directory.CreateDirectory(strCurrentDirectory & MACHINEGROUP1 & QUEUED & "[] Doohickeys\")
+                Directory.CreateDirectory(strCurrentDirectory & MACHINEGROUP1 & QUEUED & "[] Widgets\")
 
             Case 6
 
                 ' create the demo queued subdirectories and files
 
-                File.WriteAllText(strCurrentDirectory & "Machine Group 1\Queued\" & "[" & strQueuedDirectoryTimestamp & "] Gizmos\Gizmos.txt", strGizmosQueued)
+                File.WriteAllText(strCurrentDirectory & MACHINEGROUP1 & QUEUED & "[" & strQueuedDirectoryTimestamp & "] Gizmos\Gizmos.txt", strGizmosQueued)
                 ' An empty file named after a machine is placed beside the job file. Its name is
                 ' its only content.
-                File.WriteAllText(strCurrentDirectory & "Machine Group 1\Queued\" & "[" & strQueuedDirectoryTimestamp & "] Gizmos\TrackerDemo-03.txt", "")
+                File.WriteAllText(strCurrentDirectory & MACHINEGROUP1 & QUEUED & "[" & strQueuedDirectoryTimestamp & "] Gizmos\TrackerDemo-03.txt", "")
 
-                File.WriteAllText(strCurrentDirectory & "Machine Group 1\Queued\" & "[] Doohickeys\Doohickeys.txt", strDoohickeysQueued)
-                File.WriteAllText(strCurrentDirectory & "Machine Group 1\Queued\" & "[] Doohickeys\TrackerDemo-01.txt", "")
+                File.WriteAllText(strCurrentDirectory & MACHINEGROUP1 & QUEUED & "[] Doohickeys\Doohickeys.txt", strDoohickeysQueued)
+                File.WriteAllText(strCurrentDirectory & MACHINEGROUP1 & QUEUED & "[] Doohickeys\TrackerDemo-01.txt", "")
 
-                File.WriteAllText(strCurrentDirectory & "Machine Group 1\Queued\" & "[] Widgets\Widgets.txt", strWidgetsQueued)
-                File.WriteAllText(strCurrentDirectory & "Machine Group 1\Queued\" & "[] Widgets\TrackerDemo-20.txt", "")
+                File.WriteAllText(strCurrentDirectory & MACHINEGROUP1 & QUEUED & "[] Widgets\Widgets.txt", strWidgetsQueued)
+                File.WriteAllText(strCurrentDirectory & MACHINEGROUP1 & QUEUED & "[] Widgets\TrackerDemo-20.txt", "")
 
                 ' create the Machine Group 2 directory
 
@@ -827,27 +827,27 @@ Public Class frmMain
                 ' create the demo Fields file
 
                 Me.Label1.Text = Me.Label1.Text & "creating the Fields file" & vbCrLf
-                File.WriteAllText(strCurrentDirectory & "Machine Group 2\Fields.txt", strFields2)
+                File.WriteAllText(strCurrentDirectory & MACHINEGROUP2 & "Fields.txt", strFields2)
 
                 Me.Label1.Text = Me.Label1.Text & "creating the presets directory" & vbCrLf
-                Directory.CreateDirectory(strCurrentDirectory & "Machine Group 2\Presets\")
+                Directory.CreateDirectory(strCurrentDirectory & MACHINEGROUP2 & PRESETS)
 
             Case 8
 
                 ' create the demo preset files
 
-                File.WriteAllText(strCurrentDirectory & "Machine Group 2\Presets\Thingamajig.txt", strThingamajigPreset)
+                File.WriteAllText(strCurrentDirectory & MACHINEGROUP2 & PRESETS & "Thingamajig.txt", strThingamajigPreset)
 
-                File.WriteAllText(strCurrentDirectory & "Machine Group 2\Presets\Whatchamacallit.txt", strWhatchamacallitPreset)
+                File.WriteAllText(strCurrentDirectory & MACHINEGROUP2 & PRESETS & "Whatchamacallit.txt", strWhatchamacallitPreset)
 
                 Me.Label1.Text = Me.Label1.Text & "creating the queued directory" & vbCrLf
-                Directory.CreateDirectory(strCurrentDirectory & "Machine Group 2\Queued\")
+                Directory.CreateDirectory(strCurrentDirectory & MACHINEGROUP2 & QUEUED)
 
             Case 9
 
                 Me.Label1.Text = Me.Label1.Text & "creating the queued subdirectories" & vbCrLf
-                Directory.CreateDirectory(strCurrentDirectory & "Machine Group 2\Queued\" & "[] Thingamajig")
-                Directory.CreateDirectory(strCurrentDirectory & "Machine Group 2\Queued\" & "[] Whatchamacallit")
+                Directory.CreateDirectory(strCurrentDirectory & MACHINEGROUP2 & QUEUED & "[] Thingamajig")
+                Directory.CreateDirectory(strCurrentDirectory & MACHINEGROUP2 & QUEUED & "[] Whatchamacallit")
 
             ' The skip taken in state 0 lands on the state after this one, so states 1 to 10 never
             ' run in that case.
@@ -855,11 +855,11 @@ Public Class frmMain
 
                 ' create the demo queued subdirectories and files
 
-                File.WriteAllText(strCurrentDirectory & "Machine Group 2\Queued\" & "[] Thingamajig\Thingamajig.txt", strThingamajigQueued)
-                File.WriteAllText(strCurrentDirectory & "Machine Group 2\Queued\" & "[] Thingamajig\TrackerDemo-05.txt", "")
+                File.WriteAllText(strCurrentDirectory & MACHINEGROUP2 & QUEUED & "[] Thingamajig\Thingamajig.txt", strThingamajigQueued)
+                File.WriteAllText(strCurrentDirectory & MACHINEGROUP2 & QUEUED & "[] Thingamajig\TrackerDemo-05.txt", "")
 
-                File.WriteAllText(strCurrentDirectory & "Machine Group 2\Queued\" & "[] Whatchamacallit\Whatchamacallit.txt", strWhatchamacallitQueued)
-                File.WriteAllText(strCurrentDirectory & "Machine Group 2\Queued\" & "[] Whatchamacallit\TrackerDemo-07.txt", "")
+                File.WriteAllText(strCurrentDirectory & MACHINEGROUP2 & QUEUED & "[] Whatchamacallit\Whatchamacallit.txt", strWhatchamacallitQueued)
+                File.WriteAllText(strCurrentDirectory & MACHINEGROUP2 & QUEUED & "[] Whatchamacallit\TrackerDemo-07.txt", "")
 
             Case 11
 
@@ -1093,7 +1093,7 @@ Public Class frmMain
 
             DirectoryName = ""
 
-            DirectoryName = Directory.GetCurrentDirectory() & "\TrackerDemo\" & dteDate.Year.ToString() & "\" & Format(dteDate.Date, "yyyyMM") & "\" & Format(dteDate.Date, "yyyyMMdd")
+            DirectoryName = Directory.GetCurrentDirectory() & "\" & TRACKERDEMO & "\" & dteDate.Year.ToString() & "\" & Format(dteDate.Date, "yyyyMM") & "\" & Format(dteDate.Date, "yyyyMMdd")
 
         Catch exError As Exception
 
@@ -1148,7 +1148,7 @@ Public Class frmMain
                 ' Each level is checked and created from the top down.
                 If Not Directory.Exists(strDirectory) Then
 
-                    strDirectory = Directory.GetCurrentDirectory() & "\TrackerDemo"
+                    strDirectory = Directory.GetCurrentDirectory() & "\" & TRACKERDEMO
                     If Not Directory.Exists(strDirectory) Then
                         Directory.CreateDirectory(strDirectory)
                     End If
