@@ -616,7 +616,6 @@ Public Class frmMain
         Dim dblDateToSeconds As Double
         Dim dirDemoTrackerDirectories() As String
         Dim strDirectory As String
-        Dim dteNow As Date
         Dim strMachines() As String
         Dim strMachine As String
         Dim strEventFiles() As String
@@ -708,8 +707,7 @@ Public Class frmMain
 
                 ' Create the tracker data file
 
-                dteNow = DateAdd(DateInterval.Day, -1, Now)
-                Call ConvertDateToSeconds("", dteNow.Date, dblDateFromSeconds)
+                Call ConvertDateToSeconds("", DateAdd(DateInterval.Day, -1, Now).Date, dblDateFromSeconds)
                 Call ConvertDateToSeconds("", Now, dblDateToSeconds)
 
                 ' intLine is both the line number and the base cycle length in seconds. See
@@ -909,7 +907,7 @@ Public Class frmMain
         Dim dirDirectories() As String
         Dim strDirectory As String
         Dim strDirectories As String = ""
-        Dim strDirectory2 As String
+        Dim strParentDirectory As String
 
         ' The list starts with the root, entries are tab separated, and every entry ends with a
         ' tab.
@@ -922,9 +920,9 @@ Public Class frmMain
             ' new, so folders at any depth get listed.
             blnMoreDirectories = False
             dirDemoTrackerDirectories = strDirectories.Split(CChar(vbTab))
-            For Each strDirectory2 In dirDemoTrackerDirectories
-                If strDirectory2 <> "" Then
-                    dirDirectories = Directory.GetDirectories(strDirectory2)
+            For Each strParentDirectory In dirDemoTrackerDirectories
+                If strParentDirectory <> "" Then
+                    dirDirectories = Directory.GetDirectories(strParentDirectory)
                     For Each strDirectory In dirDirectories
                         If strDirectory <> "" Then
                             ' Checking with the trailing tab stops prefix hits. For example,
@@ -974,7 +972,7 @@ Public Class frmMain
         Const HEADER_STRING As String = "rec#" & vbTab & "local time" & vbTab & " UTC timestamp" & vbTab & "duration (secs)" & vbTab & "DST" & vbCrLf
 
         Dim dblDuration As Double
-        Dim dblSecondsSinceMidnightUTC As Double
+        Dim dblCycleSeconds As Double
         Dim dblCycles As Double
         Dim dteDate As Date
         Dim dteLastDate As Date
@@ -995,12 +993,12 @@ Public Class frmMain
             dblDuration = randomizer.Next(0, 1000)
             dblDuration = dblDuration / 1000
 
-            dblSecondsSinceMidnightUTC = intLine + dblDuration
-            dblCycles += dblSecondsSinceMidnightUTC
+            dblCycleSeconds = intLine + dblDuration
+            dblCycles += dblCycleSeconds
 
             ' Format and the CDbl below both use the current culture, so the text parses back to
             ' the same three-decimal value that is written to the file.
-            strDurations &= Format(dblSecondsSinceMidnightUTC, "0.000") & vbTab
+            strDurations &= Format(dblCycleSeconds, "0.000") & vbTab
 
         Loop Until dblCycles >= 3600
 
