@@ -1050,11 +1050,11 @@ Public Class frmMain
                     intCount += 1
 
                     ' Record numbers restart at #1 in every daily file.
-                    strDataFileContents &= "#" & CStr(intCount) & vbTab _
+                    strDataFileContents &= "#" & intCount & vbTab _
                                            & Format(dteDate, "HH:mm:ss") & vbTab _
                                            & Format(dteDate.ToUniversalTime, " yyyy/MM/dd HH:mm:ss.fff") & vbTab _
                                            & strCycle & vbTab _
-                                           & CStr(dteDate.IsDaylightSavingTime) & vbCrLf
+                                           & dteDate.IsDaylightSavingTime & vbCrLf
 
                     dteLastDate = dteDate
 
